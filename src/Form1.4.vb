@@ -150,7 +150,7 @@ Partial Public Class Form1
     ''' The trailing backslash lets a file name be appended directly.
     ''' </summary>
     Public Shared Function GetAppPath() As String
-        Dim strFullPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase.ToString)
+        Dim strFullPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
 
 
         'add backslash onto path if it does not exist

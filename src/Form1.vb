@@ -124,6 +124,19 @@ Partial Public Class Form1
     Private Const kTREADYTOSTART As Integer = 2
     Private Const kTSTARTED As Integer = 3
 
+    ''' <summary>
+    ''' The same state codes by name, as the timer ticks and the start and set actions compare
+    ''' them: InProc is paused and Stop is ready, waiting for Stop to be tapped.
+    ''' </summary>
+    Private Enum State
+        InProc = -1
+        [Stop] = -2
+        None = 0
+        Wait = 1
+        Start = 2
+        Target = 3
+    End Enum
+
     Private Const bIsDemo As Boolean = True
 
 #End Region
