@@ -5,6 +5,8 @@ Imports System.Reflection
 ''' Mono's message box is a form of its own; a timer finds it while the box waits for an answer.
 ''' </summary>
 Friend Class MessageBoxes
+    Implements IDisposable
+
     Public ReadOnly Texts As New List(Of String)
     Private ReadOnly replies As New Queue(Of String)
     Private WithEvents answerTimer As New Timer With {.Interval = 50}
@@ -26,9 +28,13 @@ Friend Class MessageBoxes
         End Get
     End Property
 
+    Public Sub Dispose() Implements IDisposable.Dispose
+        answerTimer.Dispose()
+    End Sub
+
     Private Sub answerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles answerTimer.Tick
         For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If TypeOf box Is Form1 OrElse Not box.Visible Then Continue For
+            If box.GetType().Name <> "MessageBoxForm" OrElse Not box.Visible Then Continue For
             Texts.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
             Dim wanted As String = If(replies.Count > 0, replies.Dequeue(), Nothing)
             Dim buttons = box.Controls.OfType(Of Button)().ToList()
@@ -42,9 +48,11 @@ End Class
 ''' <summary>
 ''' Drives one Form1 as a user does: taps its controls, answers its message boxes and lets its
 ''' timers run. The program keeps PKTimer.ini beside it; a new driver starts without one unless
-''' told to keep it.
+''' told to keep it, and closing the form answers Yes to "Close PK Timer?".
 ''' </summary>
 Friend Class Driver
+    Implements IDisposable
+
     Public ReadOnly Form As Form1
     Public ReadOnly Boxes As New MessageBoxes()
 
@@ -62,26 +70,35 @@ Friend Class Driver
     End Sub
 
     ''' <summary>Taps a control once the key bounce that follows a message box or OK is over.</summary>
-    Public Sub Tap(ByVal c As Control)
-        WaitFor(Function() Not Form.Timer5.Enabled, 3)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-        Pump(0.05)
-    End Sub
-
-    Public Sub Tap(ByVal item As MenuItem)
-        item.PerformClick()
-        Pump(0.05)
-    End Sub
-
-    ''' <summary>Taps a control that brings up message boxes, answering them with the buttons given.</summary>
     Public Sub Tap(ByVal c As Control, ByVal ParamArray answers As String())
         Boxes.Answer(answers)
-        Tap(c)
+        WaitFor(Function() Not Form.Timer5.Enabled, 3)
+        Raise(c, "OnClick", EventArgs.Empty)
     End Sub
 
     Public Sub Tap(ByVal item As MenuItem, ByVal ParamArray answers As String())
         Boxes.Answer(answers)
-        Tap(item)
+        item.PerformClick()
+        Pump(0.05)
+    End Sub
+
+    ''' <summary>
+    ''' Taps the name box, types a name and presses Enter; focus then moves on, as the program
+    ''' moves it. The display has no window manager to give the form focus, so the focus events
+    ''' are raised as the box would raise them.
+    ''' </summary>
+    Public Sub EnterName(ByVal name As String)
+        Raise(Form.TextBox1, "OnGotFocus", EventArgs.Empty)
+        Form.TextBox1.Text = name
+        Raise(Form.TextBox1, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+        Raise(Form.TextBox1, "OnLostFocus", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Taps the name box, types a name and leaves the box.</summary>
+    Public Sub LeaveName(ByVal name As String)
+        Raise(Form.TextBox1, "OnGotFocus", EventArgs.Empty)
+        Form.TextBox1.Text = name
+        Raise(Form.TextBox1, "OnLostFocus", EventArgs.Empty)
     End Sub
 
     ''' <summary>The readout as it shows, hh:mm:ss.</summary>
@@ -99,7 +116,18 @@ Friend Class Driver
     Public Sub Close()
         Boxes.Answer("Yes")
         Form.Close()
-        Pump(0.2)
+        Pump(0.1)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not Form.IsDisposed Then Close()
+        Boxes.Dispose()
+        IO.File.Delete(SettingsFile)
+    End Sub
+
+    Private Shared Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+        Pump(0.05)
     End Sub
 
     Public Shared Sub Pump(ByVal seconds As Double)

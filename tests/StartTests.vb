@@ -17,7 +17,9 @@ Public Class StartTests
                 f.Close()
             End Sub
         look.Start()
-        Form1.Main()
+        Using boxes
+            Form1.Main()
+        End Using
         Assert.Equal("PK Timer #1,#2,#3,#4,#5 00:00:00 00:00 00:00", seen)
         IO.File.Delete(Driver.SettingsFile)
     End Sub
