@@ -125,16 +125,16 @@ Partial Public Class Form1
     Private Const kTSTARTED As Integer = 3
 
     ''' <summary>
-    ''' The same state codes by name, as the timer ticks and the start and set actions compare
-    ''' them: InProc is paused and Stop is ready, waiting for Stop to be tapped.
+    ''' The same state codes by the names that the timer ticks and the start and set actions use:
+    ''' InProc is paused, and Stop is ready, with the alarm going until Stop is tapped.
     ''' </summary>
     Private Enum State
-        InProc = -1
-        [Stop] = -2
-        None = 0
-        Wait = 1
-        Start = 2
-        Target = 3
+        InProc = kTPAUSED
+        [Stop] = kTREADY
+        None = kTNOTHING
+        Wait = kTWAITING
+        Start = kTREADYTOSTART
+        Target = kTSTARTED
     End Enum
 
     Private Const bIsDemo As Boolean = True

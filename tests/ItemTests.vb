@@ -23,9 +23,12 @@ Public Class ItemTests
         Using d As New Driver()
             d.EnterName("Rice")
             d.Tap(d.Form.picMinuteAdd)
+            d.Tap(d.Form.rbReadyAt, "OK")
+            Dim doneBy As String = d.Form.lblReadyAt.Text
             d.Tap(d.Form.MenuItem12)
             Assert.Equal(4, d.Form.TabControl1.SelectedIndex)
             Assert.Equal("00:00:00", d.Readout)
+            Assert.True(d.Form.rbCountdown.Checked)
             d.EnterName("Soup")
             d.Tap(d.Form.picHourAdd)
 
@@ -33,9 +36,10 @@ Public Class ItemTests
             Assert.Equal(0, d.Form.TabControl1.SelectedIndex)
             Assert.Equal("Rice", d.Form.TextBox1.Text)
             Assert.Equal("00:01:00", d.Readout)
+            Assert.True(d.Form.rbReadyAt.Checked)
+            Assert.Equal(doneBy, d.Form.lblReadyAt.Text)
 
             d.Form.TabControl1.SelectedIndex = 4
-            d.Pump(0.05)
             Assert.Equal("Soup", d.Form.TextBox1.Text)
             Assert.Equal("01:00:00", d.Readout)
         End Using

@@ -181,9 +181,10 @@ Public Class TimingTests
         Dim console As IO.TextWriter = System.Console.Out
         Using d As New Driver()
             d.Tap(d.Form.picMinuteAdd)
-            d.Tap(d.Form.rbReadyAt, "OK")
-            ' Done By moves back with MIN - until the start is the next whole minute.
+            ' Done By moves back with MIN - until the start is the next whole minute, all within
+            ' the minute that Done By was chosen in.
             Driver.WaitFor(Function() DateTime.Now.Second < 50, 11)
+            d.Tap(d.Form.rbReadyAt, "OK")
             Dim now As DateTime = DateTime.Now
             Dim startBy As DateTime = New DateTime(now.Year, now.Month, now.Day, now.Hour, now.Minute, 0).AddMinutes(1)
             Dim doneBy As DateTime = NextHour(now.AddMinutes(1))
