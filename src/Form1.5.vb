@@ -306,10 +306,10 @@ Partial Public Class Form1
             ' want to make sure the Start for the tab is Not in the past
             Dim boo As DateTime
             boo = GetStartTime(idx)
-            ' A start hour before 12 while the clock is at 12 or later is taken as the next day.
-            ' For example, a start at 07:30 checked at 19:00 moves to tomorrow, and so does a
-            ' start at 11:50 checked at 12:05.
-            If (boo.Hour < 12) And (DateTime.Now.Hour >= 12) Then
+            ' A start hour before 12 while the clock is at 12 or later is taken as the next day
+            ' when the start is more than an hour past. For example, a start at 07:30 checked at
+            ' 19:00 moves to tomorrow, while a start at 11:50 checked at 12:05 is only late.
+            If (boo.Hour < 12) And (DateTime.Now.Hour >= 12) And (DateTime.Now.Subtract(boo).CompareTo(New TimeSpan(1, 0, 0)) > 0) Then
                 ' select the next day
                 AdjustTimesToNext(idx)
                 boo = GetStartTime(idx)

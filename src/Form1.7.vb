@@ -2,12 +2,12 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub SaveSettings()
+        Dim fs As System.IO.StreamWriter = Nothing
         Try
             ' Stores the current tab's on-screen values first so the fields written below match
             ' what is displayed.
             SaveContext(Me.TabControl1.SelectedIndex)
 
-            Dim fs As System.IO.StreamWriter
             fs = New System.IO.StreamWriter(GetAppPath() & "PKTimer.ini", False)
 
             ' File layout, which loading must read back in the same order: a version header,
@@ -26,7 +26,7 @@ Partial Public Class Form1
                     SetOriginalSettings(0)
                 End If
             Else
-                If Oduration1 <> -1 Then
+                If Oduration1 = -1 Then
                     ' Duration is kept in whole minutes, e.g. 1 h 25 min gives 1 * 60 + 25 = 85.
                     Oduration1 = CInt(GetHour(0)) * 60 + CInt(GetMinute(0))
                 End If
@@ -99,6 +99,8 @@ Partial Public Class Form1
             WriteDetail(4, fs)
             fs.Close()
         Catch ex As Exception
+            ' The writer is closed first so the file is no longer held open when it is deleted.
+            If Not fs Is Nothing Then fs.Close()
             ErrorBeep()
             System.IO.File.Delete(GetAppPath() & "PKTimer.ini")
             MsgBox("Settings could not be saved", MsgBoxStyle.OKOnly, Me.Text)
