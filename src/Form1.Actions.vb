@@ -56,12 +56,12 @@ Partial Public Class Form1
         If bInTimer Then Exit Sub
         bInTimer = True
 
-        ' Timer1 stops itself once no tab is counting toward a target, and the LED is hidden.
-        If Not (T1State = State.Target) _
-        And Not (T2State = State.Target) _
-        And Not (T3State = State.Target) _
-        And Not (T4State = State.Target) _
-        And Not (T5State = State.Target) Then
+        ' Timer1 stops itself once no tab is started, and the LED is hidden.
+        If Not (T1State = kTSTARTED) _
+        And Not (T2State = kTSTARTED) _
+        And Not (T3State = kTSTARTED) _
+        And Not (T4State = kTSTARTED) _
+        And Not (T5State = kTSTARTED) Then
             Timer1.Enabled = False
             pTimerLED.Visible = False
             ' Clear the guard before leaving, or Timer1 could never run this method again once
@@ -78,7 +78,7 @@ Partial Public Class Form1
         newStoppingTab = False
 
         ' Tab #1
-        If T1State = State.Target Then
+        If T1State = kTSTARTED Then
             ' A positive result means the ready time is still ahead. A ready time equal to now
             ' counts as reached.
             If DateTime.Compare(readyAtTime1, nextTime) > 0 Then
@@ -117,7 +117,7 @@ Partial Public Class Form1
             End If
         End If
 
-        If T2State = State.Target Then
+        If T2State = kTSTARTED Then
             If DateTime.Compare(readyAtTime2, nextTime) > 0 Then
                 If (idx = 1) Then
                     ' current tab is current, show time to go
@@ -144,7 +144,7 @@ Partial Public Class Form1
             End If
         End If
 
-        If T3State = State.Target Then
+        If T3State = kTSTARTED Then
             If DateTime.Compare(readyAtTime3, nextTime) > 0 Then
                 If (idx = 2) Then
                     ' current tab is current, show time to go
@@ -171,7 +171,7 @@ Partial Public Class Form1
             End If
         End If
 
-        If T4State = State.Target Then
+        If T4State = kTSTARTED Then
             If DateTime.Compare(readyAtTime4, nextTime) > 0 Then
                 If (idx = 3) Then
                     ' current tab is current, show time to go
@@ -198,7 +198,7 @@ Partial Public Class Form1
             End If
         End If
 
-        If T5State = State.Target Then
+        If T5State = kTSTARTED Then
             If DateTime.Compare(readyAtTime5, nextTime) > 0 Then
                 If (idx = 4) Then
                     ' current tab is current, show time to go
@@ -321,7 +321,7 @@ Partial Public Class Form1
             tsFromAutoSel = nowTime.Subtract(GetStartTime(idx))
 
             Dim result As Integer
-            If btnNum = State.None Then
+            If btnNum = kTNOTHING Then
                 ' Despite the name, ts58 is one hour here. In the None state a start more than 1
                 ' hour late asks Yes/No/Cancel. A start between 2 minutes and 1 hour late only
                 ' shows a notice and then starts. Up to 2 minutes late starts silently.
@@ -376,7 +376,7 @@ Partial Public Class Form1
                     hitFlag = True
                 End If
 
-            ElseIf btnNum = State.Wait Then
+            ElseIf btnNum = kTWAITING Then
                 If nowTime.CompareTo(GetStartTime(idx)) < 0 Then
                     ' current time is before the Start time
                     ' this really should not happen, but cover it
@@ -410,7 +410,7 @@ Partial Public Class Form1
                         EnableKeyBounce(True)
                     End If
                 End If
-            ElseIf btnNum = State.Start Then
+            ElseIf btnNum = kTREADYTOSTART Then
                 tsFromAutoSel = nowTime.Subtract(GetStartTime(idx))
                 ts58 = New TimeSpan(0, 2, 0)
 
@@ -493,9 +493,8 @@ Partial Public Class Form1
             TextBox1.Text = TabPage1.Text
             targetFlag = CBool(T1hms(5))
 
-            ' A tab counting toward a Done By time keeps the current labels. Timer1 rewrites them
-            ' on its next tick.
-            If Not (T1State = State.Target) Then
+            ' A started tab keeps the current labels. Timer1 rewrites them on its next tick.
+            If Not (T1State = kTSTARTED) Then
                 lblHrToGo.Text = T1hms(0)
                 lblMinToGo.Text = T1hms(1)
                 lblSecToGo.Text = T1hms(2)
@@ -510,7 +509,7 @@ Partial Public Class Form1
             TextBox1.Text = TabPage2.Text
             targetFlag = CBool(T2hms(5))
 
-            If Not (T2State = State.Target) Then
+            If Not (T2State = kTSTARTED) Then
                 lblHrToGo.Text = T2hms(0)
                 lblMinToGo.Text = T2hms(1)
                 lblSecToGo.Text = T2hms(2)
@@ -524,7 +523,7 @@ Partial Public Class Form1
             TextBox1.Text = TabPage3.Text
             targetFlag = CBool(T3hms(5))
 
-            If Not (T3State = State.Target) Then
+            If Not (T3State = kTSTARTED) Then
                 lblHrToGo.Text = T3hms(0)
                 lblMinToGo.Text = T3hms(1)
                 lblSecToGo.Text = T3hms(2)
@@ -538,7 +537,7 @@ Partial Public Class Form1
             TextBox1.Text = TabPage4.Text
             targetFlag = CBool(T4hms(5))
 
-            If Not (T4State = State.Target) Then
+            If Not (T4State = kTSTARTED) Then
                 lblHrToGo.Text = T4hms(0)
                 lblMinToGo.Text = T4hms(1)
                 lblSecToGo.Text = T4hms(2)
@@ -552,7 +551,7 @@ Partial Public Class Form1
             TextBox1.Text = TabPage5.Text
             targetFlag = CBool(T5hms(5))
 
-            If Not (T5State = State.Target) Then
+            If Not (T5State = kTSTARTED) Then
                 lblHrToGo.Text = T5hms(0)
                 lblMinToGo.Text = T5hms(1)
                 lblSecToGo.Text = T5hms(2)
@@ -617,15 +616,15 @@ Partial Public Class Form1
 
         btnNum = GetState(idx)
 
-        ' A tab counting toward a Done By time is marked paused.
-        If btnNum = State.Target Then
+        ' A started tab is marked paused.
+        If btnNum = kTSTARTED Then
             SetPausedStatus(idx, True)
             SetTabText(idx, GetCleanText(idx) & kPAUSED)
 
-        ElseIf btnNum = State.Stop Then
+        ElseIf btnNum = kTREADY Then
             StopAction(idx)
 
-        ElseIf (btnNum = State.Wait) Or (btnNum = State.Start) Then
+        ElseIf (btnNum = kTWAITING) Or (btnNum = kTREADYTOSTART) Then
             SetWaitingStatus(idx, False)
             SetTabText(idx, GetCleanText(idx) & kPAUSED)
         End If
@@ -682,7 +681,7 @@ Partial Public Class Form1
         idx = TabControl1.SelectedIndex
 
         ' Switching to Done By is refused once the item is in progress.
-        If GetState(idx) = State.InProc Then   ' application has been started
+        If GetState(idx) = kTPAUSED Then   ' application has been started
             ' doesn't make sense to change from mm:ss to Done By at
             ErrorBeep()
             MsgBox("This item has already been Started." & vbCrLf & vbCrLf & "Suggest you adjust " & _
@@ -894,16 +893,16 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' The alarm repeats on every tick while any tab is in the Stop state. It ends once none are.
+    ''' The alarm repeats on every tick while any tab is in the ready state. It ends once none are.
     ''' </summary>
     Private Sub Timer2_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         ' when called, plays alarm and flashes LED until user taps dismiss
 
-        If T1State = State.Stop Or _
-        T2State = State.Stop Or _
-        T3State = State.Stop Or _
-        T4State = State.Stop Or _
-        T5State = State.Stop Then
+        If T1State = kTREADY Or _
+        T2State = kTREADY Or _
+        T3State = kTREADY Or _
+        T4State = kTREADY Or _
+        T5State = kTREADY Then
             alarmCls.Play()
             ToggleTimerLED()
         Else
@@ -915,11 +914,11 @@ Partial Public Class Form1
     Private Sub Timer3_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer3.Tick
         ' wait between StartAction and Start time
 
-        If Not (T1State = State.Wait) And _
-        Not (T2State = State.Wait) And _
-        Not (T3State = State.Wait) And _
-        Not (T4State = State.Wait) And _
-        Not (T5State = State.Wait) Then
+        If Not (T1State = kTWAITING) And _
+        Not (T2State = kTWAITING) And _
+        Not (T3State = kTWAITING) And _
+        Not (T4State = kTWAITING) And _
+        Not (T5State = kTWAITING) Then
 
             Timer3.Enabled = False
             pTimerLED.Visible = False

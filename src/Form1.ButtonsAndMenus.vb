@@ -42,13 +42,13 @@ Partial Public Class Form1
     ' is ready to start.  If so, return True and set the index.
     Private Function ReadyToStart(ByRef idx As Integer) As Boolean
         ' Timers are checked from T5 down to T1, so when several are due in the same tick all of
-        ' them move to state 2, but idx is left at the lowest due index. If none is due, idx keeps
-        ' the caller's value and the result is False.
+        ' them become ready to start, but idx is left at the lowest due index. If none is due, idx
+        ' keeps the caller's value and the result is False.
         Dim rslt As Boolean = False
 
         Dim d As DateTime = DateTime.Now
 
-        If (T5State = 1) AndAlso (d.CompareTo(startAtTime5) >= 0) Then
+        If (T5State = kTWAITING) AndAlso (d.CompareTo(startAtTime5) >= 0) Then
             rslt = True
             ' The prefix is added only when it is missing, so a later call cannot stack it twice
             ' on the tab.
@@ -56,45 +56,45 @@ Partial Public Class Form1
                 SetTabText(4, kSTART & GetCleanText(4))
             End If
             idx = 4
-            ' Only state-1 timers match, and each one leaves state 1 here, so a timer is reported
+            ' Only waiting timers match, and each one stops waiting here, so a timer is reported
             ' once and not on every following tick.
-            SetState(idx, 2)
+            SetState(idx, kTREADYTOSTART)
         End If
 
-        If (T4State = 1) AndAlso (d.CompareTo(startAtTime4) >= 0) Then
+        If (T4State = kTWAITING) AndAlso (d.CompareTo(startAtTime4) >= 0) Then
             rslt = True
             If InStr(GetTabText(3), kSTART) < 1 Then
                 SetTabText(3, kSTART & GetCleanText(3))
             End If
             idx = 3
-            SetState(idx, 2)
+            SetState(idx, kTREADYTOSTART)
         End If
 
-        If (T3State = 1) AndAlso (d.CompareTo(startAtTime3) >= 0) Then
+        If (T3State = kTWAITING) AndAlso (d.CompareTo(startAtTime3) >= 0) Then
             rslt = True
             If InStr(GetTabText(2), kSTART) < 1 Then
                 SetTabText(2, kSTART & GetCleanText(2))
             End If
             idx = 2
-            SetState(idx, 2)
+            SetState(idx, kTREADYTOSTART)
         End If
 
-        If (T2State = 1) AndAlso (d.CompareTo(startAtTime2) >= 0) Then
+        If (T2State = kTWAITING) AndAlso (d.CompareTo(startAtTime2) >= 0) Then
             rslt = True
             If InStr(GetTabText(1), kSTART) < 1 Then
                 SetTabText(1, kSTART & GetCleanText(1))
             End If
             idx = 1
-            SetState(idx, 2)
+            SetState(idx, kTREADYTOSTART)
         End If
 
-        If (T1State = 1) AndAlso (d.CompareTo(startAtTime1) >= 0) Then
+        If (T1State = kTWAITING) AndAlso (d.CompareTo(startAtTime1) >= 0) Then
             rslt = True
             If InStr(GetTabText(0), kSTART) < 1 Then
                 SetTabText(0, kSTART & GetCleanText(0))
             End If
             idx = 0
-            SetState(idx, 2)
+            SetState(idx, kTREADYTOSTART)
         End If
 
         Return rslt
@@ -119,10 +119,10 @@ Partial Public Class Form1
         If bKeyBounce Then Return
         Dim idx As Integer = TabControl1.SelectedIndex
         ButtonClick(picSet)
-        ' In state 3 the time still to go shown on the labels is saved as the item's setting
+        ' While started, the time still to go shown on the labels is saved as the item's setting
         ' before the action. This way a set or stop keeps what is left rather than the first
         ' duration.
-        If GetState(idx) = 3 Then
+        If GetState(idx) = kTSTARTED Then
             SaveHour(idx, lblHrToGo.Text) ' hr
             SaveMinute(idx, lblMinToGo.Text) ' mn
             SaveSecond(idx, lblSecToGo.Text) ' sc
@@ -135,7 +135,7 @@ Partial Public Class Form1
         If bKeyBounce Then Return
         Dim idx As Integer = TabControl1.SelectedIndex
         ButtonClick(picStop)
-        If GetState(idx) = 3 Then
+        If GetState(idx) = kTSTARTED Then
             SaveHour(idx, lblHrToGo.Text)
             SaveMinute(idx, lblMinToGo.Text)
             SaveSecond(idx, lblSecToGo.Text)
@@ -386,8 +386,8 @@ Partial Public Class Form1
         Dim ck As Integer
         Dim idx As Integer = TabControl1.SelectedIndex
         ButtonClick(picCLR)
-        ' Only state -1 asks for confirmation before the duration is cleared.
-        If GetState(idx) = -1 Then
+        ' Only a paused item asks for confirmation before the duration is cleared.
+        If GetState(idx) = kTPAUSED Then
             ErrorBeep()
             ck = MsgBox("This item has been Started.  Are sure you want to CLEAR the Duration?", 4, Me.Text)
             EnableKeyBounce(True)
@@ -528,18 +528,18 @@ Partial Public Class Form1
         ' In VB, + binds tighter than &, so idx 0 gives "#1" and idx 4 gives "#5".
         If txt = "" Then txt = "#" & idx + 1
 
-        ' State map for the tab text: 1 waiting, 2 start (prefix), 3 started, -1 paused, -2 ready.
-        ' Any other state shows the bare name.
+        ' The tab text marks started, waiting, ready to start (as a prefix), paused and ready. Any
+        ' other state shows the bare name.
         Select Case state
-            Case 3
+            Case kTSTARTED
                 SetTabTextOnly(idx, txt & kSTARTED)
-            Case 1
+            Case kTWAITING
                 SetTabTextOnly(idx, txt & kWAITING)
-            Case 2
+            Case kTREADYTOSTART
                 SetTabTextOnly(idx, kSTART & txt)
-            Case -1
+            Case kTPAUSED
                 SetTabTextOnly(idx, txt & kPAUSED)
-            Case -2
+            Case kTREADY
                 SetTabTextOnly(idx, txt & kREADY)
             Case Else
                 SetTabTextOnly(idx, txt)
@@ -547,9 +547,9 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Timer4_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer4.Tick
-        ' The start sound and the LED blink repeat on every tick while any timer is in state 2.
+        ' The start sound and the LED blink repeat on every tick while any timer is ready to start.
         ' Once none is, this timer disables itself and hides the LED.
-        If (T1State = 2) Or (T2State = 2) Or (T3State = 2) Or (T4State = 2) Or (T5State = 2) Then
+        If (T1State = kTREADYTOSTART) Or (T2State = kTREADYTOSTART) Or (T3State = kTREADYTOSTART) Or (T4State = kTREADYTOSTART) Or (T5State = kTREADYTOSTART) Then
             startCls.Play()
             ToggleTimerLED()
         Else
@@ -602,9 +602,9 @@ Partial Public Class Form1
         Dim st As Integer = GetState(idx)
 
         ErrorBeep()
-        ' States above 0 and state -1 are the ones treated as having timing in progress, so only
-        ' they get the cancel warning.
-        If st > 0 Or st = -1 Then
+        ' Waiting, ready to start, started and paused are the states treated as having timing in
+        ' progress, so only they get the cancel warning.
+        If st > kTNOTHING Or st = kTPAUSED Then
             ck = MsgBox("Clear settings for this item, " & GetCleanText(idx) & ", and cancel any timing in progress?", 4, Me.Text)
         Else
             ck = MsgBox("Clear settings for this item, " & GetCleanText(idx) & "?", 4, Me.Text)

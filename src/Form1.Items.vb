@@ -33,7 +33,7 @@ Partial Public Class Form1
 
     End Sub
     Private Sub ClearItem(ByVal idx As Int32, ByVal bClearText As Boolean)
-        Call SetState(idx, 0)
+        Call SetState(idx, kTNOTHING)
         If bClearText Then
             Call SetTabText(idx, "#" & (idx + 1))
         Else
@@ -259,23 +259,23 @@ Partial Public Class Form1
         bInternalEvent = False
     End Sub
     ''' <summary>
-    ''' Started (3) and ready (-2) enable Stop only. Codes 1 and 2 enable Start only. A cleared
+    ''' Started and ready enable Stop only. Waiting and ready to start enable Start only. A cleared
     ''' timer enables Start only when some of the hours, minutes or seconds labels is not zero. Any
-    ''' other code, such as paused or stopped, enables Start.
+    ''' other state, such as paused or stopped, enables Start.
     ''' </summary>
     Private Sub SetStartStopButtons(ByVal idx As Int32)
         Dim s As Int32 = GetState(idx)
-        If s = 3 Or s = -2 Then
+        If s = kTSTARTED Or s = kTREADY Then
             picStartDisabled.Visible = True
             picStart.Visible = False
             picStop.Visible = True
             picStopDisabled.Visible = False
-        ElseIf s = 1 Or s = 2 Then
+        ElseIf s = kTWAITING Or s = kTREADYTOSTART Then
             picStartDisabled.Visible = False
             picStart.Visible = True
             picStop.Visible = False
             picStopDisabled.Visible = True
-        ElseIf s = 0 Then
+        ElseIf s = kTNOTHING Then
             If Me.lblHrToGo.Text = kDOUBLEZERO And Me.lblMinToGo.Text = kDOUBLEZERO And Me.lblSecToGo.Text = kDOUBLEZERO Then
                 picStartDisabled.Visible = True
                 picStart.Visible = False
@@ -514,8 +514,8 @@ Partial Public Class Form1
 
     End Sub
     ''' <summary>
-    ''' State codes: 0 cleared, 1 waiting, 3 started, -1 paused, -2 ready, -4 stopped. Every change
-    ''' calls UpdateSchedule, so set states only through here.
+    ''' stat is one of the kT state codes. Every change calls UpdateSchedule, so set states only
+    ''' through here.
     ''' </summary>
     Private Sub SetState(ByVal idx As Int32, ByVal stat As Int32)
         Select Case idx
@@ -533,7 +533,7 @@ Partial Public Class Form1
         Call UpdateSchedule()
     End Sub
     ''' <summary>
-    ''' An index outside 0 to 4 matches no case and returns 0, the cleared state.
+    ''' An index outside 0 to 4 matches no case and returns kTNOTHING, the cleared state.
     ''' </summary>
     Private Function GetState(ByVal idx As Int32) As Int32
         Select Case idx
@@ -552,9 +552,9 @@ Partial Public Class Form1
     Private Sub SetStartedStatus(ByVal idx As Int32, ByVal status As Boolean)
         Dim s As Int32
         If status = True Then
-            s = 3
+            s = kTSTARTED
         Else
-            s = 0
+            s = kTNOTHING
         End If
         Call SetState(idx, s)
 
@@ -562,36 +562,36 @@ Partial Public Class Form1
     Private Sub SetPausedStatus(ByVal idx As Int32, ByVal status As Boolean)
         Dim s As Int32
         If status = True Then
-            s = -1
+            s = kTPAUSED
         Else
-            s = 0
+            s = kTNOTHING
         End If
         Call SetState(idx, s)
     End Sub
     Private Sub SetReadyStatus(ByVal idx As Int32, ByVal status As Boolean)
         Dim s As Int32
         If status = True Then
-            s = -2
+            s = kTREADY
         Else
-            s = 0
+            s = kTNOTHING
         End If
         Call SetState(idx, s)
     End Sub
     Private Sub SetWaitingStatus(ByVal idx As Int32, ByVal status As Boolean)
         Dim s As Int32
         If status = True Then
-            s = 1
+            s = kTWAITING
         Else
-            s = 0
+            s = kTNOTHING
         End If
         Call SetState(idx, s)
     End Sub
     Private Sub SetStoppedStatus(ByVal idx As Int32, ByVal status As Boolean)
         Dim s As Int32
         If status Then
-            s = -4
+            s = kTSTOPPED
         Else
-            s = 0
+            s = kTNOTHING
         End If
         Call SetState(idx, s)
 
@@ -599,7 +599,7 @@ Partial Public Class Form1
 
     Private Function GetStartedStatus(ByVal idx As Int32) As Boolean
         Dim s As Int32 = GetState(idx)
-        If s = 3 Then
+        If s = kTSTARTED Then
             GetStartedStatus = True
         Else
             GetStartedStatus = False
@@ -607,7 +607,7 @@ Partial Public Class Form1
     End Function
     Private Function GetPausedStatus(ByVal idx As Int32) As Boolean
         Dim s As Int32 = GetState(idx)
-        If s = -1 Then
+        If s = kTPAUSED Then
             GetPausedStatus = True
         Else
             GetPausedStatus = False
@@ -615,7 +615,7 @@ Partial Public Class Form1
     End Function
     Private Function GetStoppedStatus(ByVal idx As Int32) As Boolean
         Dim s As Int32 = GetState(idx)
-        If s = -4 Then
+        If s = kTSTOPPED Then
             GetStoppedStatus = True
         Else
             GetStoppedStatus = False
@@ -623,7 +623,7 @@ Partial Public Class Form1
     End Function
     Private Function GetWaitingStatus(ByVal idx As Int32) As Boolean
         Dim s As Int32 = GetState(idx)
-        If s = 1 Then
+        If s = kTWAITING Then
             GetWaitingStatus = True
         Else
             GetWaitingStatus = False
@@ -631,7 +631,7 @@ Partial Public Class Form1
     End Function
     Private Function GetReadyStatus(ByVal idx As Int32) As Boolean
         Dim s As Int32 = GetState(idx)
-        If s = -2 Then
+        If s = kTREADY Then
             GetReadyStatus = True
         Else
             GetReadyStatus = False
@@ -707,14 +707,14 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' Outside target mode, or when a target timer is started (3) or paused (-1), the ready time is
+    ''' Outside target mode, or when a target timer is started or paused, the ready time is
     ''' now plus the remaining h:m:s. For example, 17:10 plus 1:20:00 gives 18:30. Otherwise the
     ''' ready time stays fixed and only the start time is worked back from it.
     ''' </summary>
     Private Sub UpdateReadyAt(ByVal idx As Int32)
         Dim bTarget As Boolean = GetTargetStatus(idx)
         Dim nState As Int32 = GetState(idx)
-        If bTarget = False Or (bTarget = True And nState = 3) Or (bTarget = True And nState = -1) Then
+        If bTarget = False Or (bTarget = True And nState = kTSTARTED) Or (bTarget = True And nState = kTPAUSED) Then
             Dim r As DateTime
             r = DateTime.Now
             r = r.AddHours(CDbl(Me.GetHour(idx)))
@@ -856,7 +856,7 @@ Partial Public Class Form1
         Dim nState As Int32 = GetState(idx)
         ' While started or paused, the start label keeps its text so it does not move on each
         ' update. It is filled from the original start only while it still shows kTZERO.
-        If (nState = 3 Or nState = -1) Then
+        If (nState = kTSTARTED Or nState = kTPAUSED) Then
             If Me.lblStartAt.Text = kTZERO Then
                 Me.lblStartAt.Text = (Me.GetOriginalStartTime(idx)).ToShortTimeString
             End If
@@ -880,7 +880,7 @@ Partial Public Class Form1
         End If
         ' Editing a cleared timer drops any saved original duration. Edits to a timer in any other
         ' state keep it.
-        If nState = 0 Then
+        If nState = kTNOTHING Then
             Call SetOriginalDuration(tabnum, -1)
         End If
         Me.lblHrToGo.Text = s
@@ -920,7 +920,7 @@ Partial Public Class Form1
             T5hms(1) = s
         End If
         Me.lblMinToGo.Text = s
-        If nState = 0 Then
+        If nState = kTNOTHING Then
             Call SetOriginalDuration(tabnum, -1)
         End If
 
@@ -961,7 +961,7 @@ Partial Public Class Form1
             T5hms(2) = s
         End If
         Me.lblSecToGo.Text = s
-        If nState = 0 Then
+        If nState = kTNOTHING Then
             Call SetOriginalDuration(tabnum, -1)
         End If
     End Sub

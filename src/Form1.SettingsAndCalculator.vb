@@ -155,7 +155,7 @@ Partial Public Class Form1
         index = Me.TabControl1.SelectedIndex
 
         Select Case GetState(CInt(index))
-            Case 0, -4
+            Case kTNOTHING, kTSTOPPED
                 ' An idle state still counts as stoppable when the tab text shows the paused
                 ' marker.
                 If InStr(GetTabText(CInt(index)), kPAUSED) > 0 Then
@@ -319,11 +319,11 @@ Partial Public Class Form1
         Dim state As Integer
 
         state = GetState(idx)
-        ' Zero or negative states have nothing to wait for. Only state 1 uses the start time and
-        ' only state 3 the ready time.
-        If state <= 0 Then Exit Sub
+        ' States at or below kTNOTHING have nothing to wait for. Only a waiting timer uses the start
+        ' time and only a started one the ready time.
+        If state <= kTNOTHING Then Exit Sub
         Select Case state
-            Case 1
+            Case kTWAITING
                 Dim startTime As DateTime = GetStartTime(idx)
                 If startTime < resultTime Then
                     ' Times already passed are skipped, so the wake-up is never set in the past.
@@ -331,7 +331,7 @@ Partial Public Class Form1
                         resultTime = startTime
                     End If
                 End If
-            Case 3
+            Case kTSTARTED
                 Dim readyAtTime As DateTime = GetReadyAtTime(idx)
                 If readyAtTime < resultTime Then
                     If readyAtTime > dtNow Then

@@ -1,6 +1,11 @@
 Option Strict On
 Option Explicit On
 
+Imports System.ComponentModel
+Imports System.Data.Common
+Imports Microsoft.VisualBasic
+Imports System.Media
+Imports Microsoft.WindowsCE.Forms
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
@@ -123,19 +128,6 @@ Partial Public Class Form1
     Private Const kTWAITING As Integer = 1
     Private Const kTREADYTOSTART As Integer = 2
     Private Const kTSTARTED As Integer = 3
-
-    ''' <summary>
-    ''' The same state codes by the names that the timer ticks and the start and set actions use:
-    ''' InProc is paused, and Stop is ready, with the alarm going until Stop is tapped.
-    ''' </summary>
-    Private Enum State
-        InProc = kTPAUSED
-        [Stop] = kTREADY
-        None = kTNOTHING
-        Wait = kTWAITING
-        Start = kTREADYTOSTART
-        Target = kTSTARTED
-    End Enum
 
     Private Const bIsDemo As Boolean = True
 
