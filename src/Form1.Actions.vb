@@ -712,8 +712,8 @@ Partial Public Class Form1
                 EnableKeyBounce(True)
                 bFirstTime = False
 
-                ' A result of 1 is OK. Any other result reverts to countdown mode.
-                If Not (aret = 1) Then ' <cancel> button pressed
+                ' Any result other than OK reverts to countdown mode.
+                If Not (aret = MsgBoxResult.Ok) Then ' <cancel> button pressed
                     rbCountdown.Checked = True
                     pHRMIN.Visible = True
                     pDONEBY.Visible = False

@@ -204,7 +204,7 @@ Partial Public Class Form1
                 UpdateReadyAt(idx)
             Else
                 ErrorBeep()
-                MsgBox("The HR Minus button decrements hours for the selection." & vbCrLf & vbCrLf & "Duration is selected and the hour 00", 0, Me.Text)
+                MsgBox("The HR Minus button decrements hours for the selection." & vbCrLf & vbCrLf & "Duration is selected and the hour 00", MsgBoxStyle.OkOnly, Me.Text)
                 EnableKeyBounce(True)
                 Return
             End If
@@ -297,7 +297,7 @@ Partial Public Class Form1
                     SaveSecond(idx, kDOUBLEZERO)
                 Else
                     ErrorBeep()
-                    MsgBox("The MIN Minus button decrements minutes for the selection." & vbCrLf & vbCrLf & "Duration is selected and the value is 00:00:00", 0, Me.Text)
+                    MsgBox("The MIN Minus button decrements minutes for the selection." & vbCrLf & vbCrLf & "Duration is selected and the value is 00:00:00", MsgBoxStyle.OkOnly, Me.Text)
                     EnableKeyBounce(True)
                     Return
                 End If
@@ -316,7 +316,7 @@ Partial Public Class Form1
             If GetPausedStatus(idx) Then
                 ErrorBeep()
                 ErrorBeep()
-                ck = MsgBox("This item has been Started.  Do you want to Stop it?" & vbCrLf & vbCrLf & "If No, then set HR or MIN to some value", 4, Me.Text)
+                ck = MsgBox("This item has been Started.  Do you want to Stop it?" & vbCrLf & vbCrLf & "If No, then set HR or MIN to some value", MsgBoxStyle.YesNo, Me.Text)
                 EnableKeyBounce(True)
                 If ck = vbYes Then
                     SetStartedStatus(idx, False)
@@ -327,7 +327,7 @@ Partial Public Class Form1
                 ' zero duration is rejected here.
                 If GetTargetStatus(idx) Then
                     ErrorBeep()
-                    MsgBox("The Duration cannot be 00:00:00", 0, Me.Text)
+                    MsgBox("The Duration cannot be 00:00:00", MsgBoxStyle.OkOnly, Me.Text)
                     EnableKeyBounce(True)
                     rbCountdown.Checked = True
                     pHRMIN.Visible = True : pDONEBY.Visible = False
@@ -389,7 +389,7 @@ Partial Public Class Form1
         ' Only a paused item asks for confirmation before the duration is cleared.
         If GetState(idx) = kTPAUSED Then
             ErrorBeep()
-            ck = MsgBox("This item has been Started.  Are sure you want to CLEAR the Duration?", 4, Me.Text)
+            ck = MsgBox("This item has been Started.  Are sure you want to CLEAR the Duration?", MsgBoxStyle.YesNo, Me.Text)
             EnableKeyBounce(True)
 
             If ck <> vbYes Then Return
@@ -447,14 +447,14 @@ Partial Public Class Form1
         If rbCountdown.Checked Then ' Minutes to Go
             If lblMinToGo.Text = kDOUBLEZERO Then
                 ErrorBeep()
-                MsgBox("The Zero button clears the minutes for the selection." & vbCrLf & vbCrLf & "Duration is selected and the minutes are already 00", 0, Me.Text)
+                MsgBox("The Zero button clears the minutes for the selection." & vbCrLf & vbCrLf & "Duration is selected and the minutes are already 00", MsgBoxStyle.OkOnly, Me.Text)
                 EnableKeyBounce(True)
                 Return
             End If
 
         ElseIf InStr(lblReadyAt.Text, ":00") > 0 Then
             ErrorBeep()
-            MsgBox("The Zero button clears the minutes for the selection." & vbCrLf & vbCrLf & "Done By time is selected and the minutes are already 00", 0, Me.Text)
+            MsgBox("The Zero button clears the minutes for the selection." & vbCrLf & vbCrLf & "Done By time is selected and the minutes are already 00", MsgBoxStyle.OkOnly, Me.Text)
             EnableKeyBounce(True)
             Return
         End If
@@ -480,7 +480,7 @@ Partial Public Class Form1
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ErrorBeep()
-        Dim ck As Integer = MsgBox("Close " & Me.Text & "?" & vbCrLf & vbCrLf & "Current settings will be saved but any timing in progress will be cancelled." & vbCrLf & vbCrLf, 4, Me.Text)
+        Dim ck As Integer = MsgBox("Close " & Me.Text & "?" & vbCrLf & vbCrLf & "Current settings will be saved but any timing in progress will be cancelled." & vbCrLf & vbCrLf, MsgBoxStyle.YesNo, Me.Text)
         If ck = vbNo Then
             e.Cancel = True
         Else
@@ -566,7 +566,7 @@ Partial Public Class Form1
         Dim d As String = ""
         d = " Demo"
 
-        MsgBox("Pocket Kitchen Timer, V1.1.2" & d & vbCrLf & vbCrLf & "Copyright (c) 2003 Sample Works." & vbCrLf & vbCrLf & "Unauthorized duplication or distribution of this program or any portion of it may result in civil and criminal penalities and will be prosectued to the maximum extent allowed by law." & vbCrLf & vbCrLf & "www.sampleworks.example", 0, Me.Text)
+        MsgBox("Pocket Kitchen Timer, V1.1.2" & d & vbCrLf & vbCrLf & "Copyright (c) 2003 Sample Works." & vbCrLf & vbCrLf & "Unauthorized duplication or distribution of this program or any portion of it may result in civil and criminal penalities and will be prosectued to the maximum extent allowed by law." & vbCrLf & vbCrLf & "www.sampleworks.example", MsgBoxStyle.OkOnly, Me.Text)
         EnableKeyBounce(True)
     End Sub
 
@@ -579,14 +579,14 @@ Partial Public Class Form1
 
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         ErrorBeep()
-        Dim ck As Integer = MsgBox("Clear ALL settings and cancel any timings in progress?", 4, Me.Text)
+        Dim ck As Integer = MsgBox("Clear ALL settings and cancel any timings in progress?", MsgBoxStyle.YesNo, Me.Text)
         EnableKeyBounce(True)
         If ck <> vbYes Then Return
 
         If ck = vbYes Then
             ErrorBeep()
-            ' 3 + 256 is Yes/No/Cancel with No as the default button. Cancel clears nothing.
-            ck = MsgBox("Clear text, too?", 3 + 256, Me.Text)
+            ' Cancel clears nothing.
+            ck = MsgBox("Clear text, too?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.DefaultButton2, Me.Text)
             EnableKeyBounce(True)
             If ck = vbYes Then
                 ClearAllItems(True)
@@ -605,9 +605,9 @@ Partial Public Class Form1
         ' Waiting, ready to start, started and paused are the states treated as having timing in
         ' progress, so only they get the cancel warning.
         If st > kTNOTHING Or st = kTPAUSED Then
-            ck = MsgBox("Clear settings for this item, " & GetCleanText(idx) & ", and cancel any timing in progress?", 4, Me.Text)
+            ck = MsgBox("Clear settings for this item, " & GetCleanText(idx) & ", and cancel any timing in progress?", MsgBoxStyle.YesNo, Me.Text)
         Else
-            ck = MsgBox("Clear settings for this item, " & GetCleanText(idx) & "?", 4, Me.Text)
+            ck = MsgBox("Clear settings for this item, " & GetCleanText(idx) & "?", MsgBoxStyle.YesNo, Me.Text)
         End If
         EnableKeyBounce(True)
 
@@ -616,7 +616,7 @@ Partial Public Class Form1
         ' clear this item
 
         ErrorBeep()
-        ck = MsgBox("Clear text, too?", 3 + 256, Me.Text)
+        ck = MsgBox("Clear text, too?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.DefaultButton2, Me.Text)
         EnableKeyBounce(True)
         If ck = vbYes Then
             ClearItem(idx, True)
