@@ -1,6 +1,3 @@
-Imports FirstForm = Microsoft.WindowsCE.Forms
-Imports SecondForm = System.Windows.Forms
-
 Imports System.Runtime.InteropServices
 
 Partial Public Class Form1
@@ -270,12 +267,11 @@ Partial Public Class Form1
         Dim ret As Boolean
         Dim hitFlag As Boolean
         Dim doneByFlag As Boolean
-        Dim btnNum As Integer
+        Dim nState As Integer
 
         Dim tsFromAutoSel As TimeSpan
         Dim nowTime As DateTime
-        Dim selTime As DateTime
-        Dim ts58 As TimeSpan
+        Dim lateLimit As TimeSpan
         Dim startedText As String
 
         ret = False
@@ -290,7 +286,7 @@ Partial Public Class Form1
             Return ret
         End If
 
-        btnNum = GetState(idx)
+        nState = GetState(idx)
         doneByFlag = GetTargetStatus(idx)
 
         ' Only countdown mode takes its times from the current time. Done By mode checks the
@@ -304,15 +300,15 @@ Partial Public Class Form1
             ' user may have changed Duration or Done By time
             ' may have by passed AutoSel code
             ' want to make sure the Start for the tab is Not in the past
-            Dim boo As DateTime
-            boo = GetStartTime(idx)
+            Dim startTime As DateTime
+            startTime = GetStartTime(idx)
             ' A start hour before 12 while the clock is at 12 or later is taken as the next day
             ' when the start is more than an hour past. For example, a start at 07:30 checked at
             ' 19:00 moves to tomorrow, while a start at 11:50 checked at 12:05 is only late.
-            If (boo.Hour < 12) And (DateTime.Now.Hour >= 12) And (DateTime.Now.Subtract(boo).CompareTo(New TimeSpan(1, 0, 0)) > 0) Then
+            If (startTime.Hour < 12) And (DateTime.Now.Hour >= 12) And (DateTime.Now.Subtract(startTime).CompareTo(New TimeSpan(1, 0, 0)) > 0) Then
                 ' select the next day
                 AdjustTimesToNext(idx)
-                boo = GetStartTime(idx)
+                startTime = GetStartTime(idx)
             End If
 
             nowTime = DateTime.Now ' save Current DateTime Object
@@ -321,13 +317,13 @@ Partial Public Class Form1
             tsFromAutoSel = nowTime.Subtract(GetStartTime(idx))
 
             Dim result As Integer
-            If btnNum = kTNOTHING Then
-                ' Despite the name, ts58 is one hour here. In the None state a start more than 1
-                ' hour late asks Yes/No/Cancel. A start between 2 minutes and 1 hour late only
-                ' shows a notice and then starts. Up to 2 minutes late starts silently.
-                ts58 = New TimeSpan(1, 0, 0)
+            If nState = kTNOTHING Then
+                ' In the cleared state a start more than 1 hour late asks Yes/No/Cancel. A start
+                ' between 2 minutes and 1 hour late only shows a notice and then starts. Up to 2
+                ' minutes late starts silently.
+                lateLimit = New TimeSpan(1, 0, 0)
                 If nowTime.CompareTo(GetStartTime(idx)) > 0 Then
-                    If tsFromAutoSel.CompareTo(ts58) > 0 Then
+                    If tsFromAutoSel.CompareTo(lateLimit) > 0 Then
                         ' after the Start time
                         ErrorBeep()
                         result = MsgBox("The Start time for this item is: " & lblStartAt.Text & _
@@ -376,7 +372,7 @@ Partial Public Class Form1
                     hitFlag = True
                 End If
 
-            ElseIf btnNum = kTWAITING Then
+            ElseIf nState = kTWAITING Then
                 If nowTime.CompareTo(GetStartTime(idx)) < 0 Then
                     ' current time is before the Start time
                     ' this really should not happen, but cover it
@@ -398,9 +394,9 @@ Partial Public Class Form1
 
                 Else ' nowTime >= Start time
                     tsFromAutoSel = nowTime.Subtract(GetStartTime(idx))
-                    ts58 = New TimeSpan(0, 2, 0)
+                    lateLimit = New TimeSpan(0, 2, 0)
 
-                    If tsFromAutoSel.CompareTo(ts58) > 0 Then
+                    If tsFromAutoSel.CompareTo(lateLimit) > 0 Then
                         ErrorBeep()
                         result = MsgBox("The Start time for this item is: " & lblStartAt.Text & _
                                       "." & vbCrLf & vbCrLf & "The current time is " & _
@@ -410,11 +406,11 @@ Partial Public Class Form1
                         EnableKeyBounce(True)
                     End If
                 End If
-            ElseIf btnNum = kTREADYTOSTART Then
+            ElseIf nState = kTREADYTOSTART Then
                 tsFromAutoSel = nowTime.Subtract(GetStartTime(idx))
-                ts58 = New TimeSpan(0, 2, 0)
+                lateLimit = New TimeSpan(0, 2, 0)
 
-                If tsFromAutoSel.CompareTo(ts58) > 0 Then
+                If tsFromAutoSel.CompareTo(lateLimit) > 0 Then
                     ErrorBeep()
                     result = MsgBox("The Start time for this item is: " & lblStartAt.Text & _
                                   "." & vbCrLf & vbCrLf & "The current time is " & _
@@ -577,7 +573,6 @@ Partial Public Class Form1
 
     Private Sub tbMinutes_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbMinutes.ValueChanged
         Dim selectedTab As Integer
-        Dim lastTime As DateTime
         Dim diffTime As Integer
 
         If bInternalEvent Then Exit Sub
@@ -612,19 +607,19 @@ Partial Public Class Form1
 
     Private Sub SetAction(ByVal idx As Integer)
         ' idx  = 0, 1, 2, 3, 4
-        Dim btnNum As Integer
+        Dim nState As Integer
 
-        btnNum = GetState(idx)
+        nState = GetState(idx)
 
         ' A started tab is marked paused.
-        If btnNum = kTSTARTED Then
+        If nState = kTSTARTED Then
             SetPausedStatus(idx, True)
             SetTabText(idx, GetCleanText(idx) & kPAUSED)
 
-        ElseIf btnNum = kTREADY Then
+        ElseIf nState = kTREADY Then
             StopAction(idx)
 
-        ElseIf (btnNum = kTWAITING) Or (btnNum = kTREADYTOSTART) Then
+        ElseIf (nState = kTWAITING) Or (nState = kTREADYTOSTART) Then
             SetWaitingStatus(idx, False)
             SetTabText(idx, GetCleanText(idx) & kPAUSED)
         End If
@@ -667,7 +662,6 @@ Partial Public Class Form1
     Private Sub rbReadyAt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbReadyAt.Click
         Dim selTime As DateTime
         Dim idx As Integer
-        Dim newTime As DateTime
         Dim curTime As DateTime
 
         ' Clicks while the time panel is hidden revert to countdown mode.
@@ -724,7 +718,6 @@ Partial Public Class Form1
 
         curTime = DateTime.Now
 
-        Dim w57 As TimeSpan
         Dim bGoodTime As Boolean
 
         ' if Target = false, then we are typing hh:mm:ss 

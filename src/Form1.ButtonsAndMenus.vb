@@ -345,8 +345,6 @@ Partial Public Class Form1
                 pHRMIN.Visible = True : pDONEBY.Visible = False
             End If
 
-            Dim tt As String = GetTabText(idx)
-
             bPaused = GetPausedStatus(idx)
 
             UpdateReadyAt(idx)

@@ -163,10 +163,10 @@ Partial Public Class Form1
     End Function
 
     Private Sub Help()
-        Dim pin As String = GetAppPath()
+        Dim appPath As String = GetAppPath()
         ' The help page is opened in iexplore.exe by a file: URL built from the application
         ' folder.
-        Module1.CreateProcess("iexplore.exe", "file:" & pin & "PocketKitchenTimerHelp.html", CType(Nothing, ProcessInfo))
+        Module1.CreateProcess("iexplore.exe", "file:" & appPath & "PocketKitchenTimerHelp.html", Nothing)
 
     End Sub
 
@@ -829,16 +829,13 @@ Partial Public Class Form1
 
     End Sub
 
-    ''' <summary>
-    ''' idx is untyped, so every use goes through CInt.
-    ''' </summary>
-    Private Sub SetOriginalSettings(ByVal idx)
-        Call SetOriginalStartAtTime(CInt(idx), Me.GetStartTime(CInt(idx)))
-        Call SetOriginalReadyAtTime(CInt(idx), Me.GetReadyAtTime(CInt(idx)))
+    Private Sub SetOriginalSettings(ByVal idx As Int32)
+        Call SetOriginalStartAtTime(idx, Me.GetStartTime(idx))
+        Call SetOriginalReadyAtTime(idx, Me.GetReadyAtTime(idx))
         ' The duration in minutes counts only the Hours and Minutes parts of the span. Seconds are
         ' dropped: a span of 1:25:40 is saved as 85.
-        Dim span As TimeSpan = Me.GetReadyAtTime(CInt(idx)).Subtract(Me.GetStartTime(CInt(idx)))
-        Call Me.SetOriginalDuration(CInt(idx), (span.Minutes + span.Hours * 60))
+        Dim span As TimeSpan = Me.GetReadyAtTime(idx).Subtract(Me.GetStartTime(idx))
+        Call Me.SetOriginalDuration(idx, (span.Minutes + span.Hours * 60))
 
     End Sub
 
@@ -926,10 +923,7 @@ Partial Public Class Form1
 
     End Sub
 
-    ''' <summary>
-    ''' tabnum is an Object, so the comparisons are late bound.
-    ''' </summary>
-    Private Function GetMinute(ByVal tabnum As Object) As String
+    Private Function GetMinute(ByVal tabnum As Int32) As String
 
         If tabnum = 0 Then
 
@@ -965,7 +959,7 @@ Partial Public Class Form1
             Call SetOriginalDuration(tabnum, -1)
         End If
     End Sub
-    Private Function GetSecond(ByVal tabnum As Object) As Object
+    Private Function GetSecond(ByVal tabnum As Int32) As String
 
         If tabnum = 0 Then
 

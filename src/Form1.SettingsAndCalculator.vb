@@ -151,22 +151,22 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
-        Dim index As Object
+        Dim index As Integer
         index = Me.TabControl1.SelectedIndex
 
-        Select Case GetState(CInt(index))
+        Select Case GetState(index)
             Case kTNOTHING, kTSTOPPED
                 ' An idle state still counts as stoppable when the tab text shows the paused
                 ' marker.
-                If InStr(GetTabText(CInt(index)), kPAUSED) > 0 Then
-                    StopAction(CInt(index))
+                If InStr(GetTabText(index), kPAUSED) > 0 Then
+                    StopAction(index)
                 Else
                     ErrorBeep()
                     MsgBox("This item is not active", MsgBoxStyle.OKOnly, Me.Text)
                     EnableKeyBounce(True)
                 End If
             Case Else
-                StopAction(CInt(index))
+                StopAction(index)
         End Select
     End Sub
 
